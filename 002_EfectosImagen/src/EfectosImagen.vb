@@ -215,7 +215,7 @@ Public Class EfectosImagen
                 ' size of 7, CInt(3.5) is 4, and the window would be 9 wide, not 7.
                 For z = x - CInt(m.Width / 2) To x + CInt(m.Width / 2)
                     For w = y - CInt(m.Height / 2) To y + CInt(m.Height / 2)
-                        If ((z > 0 And z < Imagen.PhysicalDimension.Width) And (w > 0 And w < Imagen.PhysicalDimension.Height)) Then
+                        If ((z >= 0 And z < Imagen.PhysicalDimension.Width) And (w >= 0 And w < Imagen.PhysicalDimension.Height)) Then
                             colores.Add(Imagen.GetPixel(z, w))
                         End If
                     Next
@@ -865,6 +865,35 @@ Public Class EfectosImagen
     End Function
 
     Function EspaciosDeColor(ByVal Imagen As Bitmap) As Bitmap
+        ' Cambia el espacio de color de RGB a YUV: Y queda en el canal rojo, U en el verde y
+        ' V en el azul. U y V van de -0.5 a 0.5 (la YUV digital, YCbCr), así que se les suma
+        ' la mitad de la escala (128) y nunca salen de 0 - 255: un gris deja U y V en la
+        ' mitad, el rojo puro da (76, 84, 255) y el verde puro (150, 43, 21).
+        Dim nuevaImagen As New Bitmap(Imagen.Width, Imagen.Height)
+        Dim miRectangulo As New Rectangle(0, 0, Imagen.Width, Imagen.Height)
+
+        Dim ejeRojo() As Single = {0.299, -0.169, 0.5, 0, 0}
+        Dim ejeVerde() As Single = {0.587, -0.331, -0.419, 0, 0}
+        Dim ejeAzul() As Single = {0.114, 0.5, -0.081, 0, 0}
+        Dim ejeAlpha() As Single = {0, 0, 0, 1, 0}
+        Dim otroEje() As Single = {0, 0.5, 0.5, 0, 1}
+
+        Dim MatrizDeColor(4)() As Single
+        MatrizDeColor(0) = ejeRojo
+        MatrizDeColor(1) = ejeVerde
+        MatrizDeColor(2) = ejeAzul
+        MatrizDeColor(3) = ejeAlpha
+        MatrizDeColor(4) = otroEje
+
+        Dim colorMap As New System.Drawing.Imaging.ColorMatrix(MatrizDeColor)
+        Dim plumaDeColor As New System.Drawing.Imaging.ImageAttributes
+        plumaDeColor.SetColorMatrix(colorMap)
+        Dim grafico As Graphics = Graphics.FromImage(nuevaImagen)
+        grafico.DrawImage(Imagen, miRectangulo, 0, 0, Imagen.Width, Imagen.Height, GraphicsUnit.Pixel, plumaDeColor)
+        grafico.Dispose()
+        plumaDeColor.Dispose()
+
+        Return nuevaImagen
     End Function
 
 #End Region
@@ -1138,6 +1167,7 @@ Public Class EfectosImagen
 
         ' unlock the bits, critical!
         bmp1.UnlockBits(bmData1)
+        Imagen.UnlockBits(bmData2)
 
         Return bmp1
     End Function
@@ -1460,7 +1490,7 @@ Public Class EfectosImagen
         Dim saturation As Single = 1.0F - VALOR / 100
         Dim satRed As Single = saturation * 0.299F
         Dim satGreen As Single = saturation * 0.587F
-        Dim satBlue As Single = saturation * 0.144F
+        Dim satBlue As Single = saturation * 0.114F
 
         Dim ColorMatrix As New ColorMatrix(New Single()() _
                             {New Single() {satRed + VALOR / 100, satRed, satRed, 0, 0}, _
@@ -1574,9 +1604,25 @@ Public Class EfectosImagen
 #Region "Varios Efectos"
 
     Function InvertirColores(ByVal Imagen As Bitmap) As Bitmap
+        ' Invertir los colores es el efecto Negativo: cada canal pasa a 255 - v, el alfa se
+        ' conserva y la imagen de entrada no cambia.
+        Return Negativo(Imagen)
     End Function
 
     Function ValoresAlfa(ByVal Imagen As Bitmap) As Bitmap
+        ' Muestra el alfa de cada pixel como un nivel de gris en una imagen nueva y opaca:
+        ' un pixel transparente sale negro, uno opaco blanco y A = 128 da (128, 128, 128).
+        Dim nuevaImagen As New Bitmap(Imagen.Width, Imagen.Height, System.Drawing.Imaging.PixelFormat.Format32bppArgb)
+        Dim pixel As Color
+
+        For y As Integer = 0 To Imagen.Height - 1
+            For x As Integer = 0 To Imagen.Width - 1
+                pixel = Imagen.GetPixel(x, y)
+                nuevaImagen.SetPixel(x, y, Color.FromArgb(255, pixel.A, pixel.A, pixel.A))
+            Next
+        Next
+
+        Return nuevaImagen
     End Function
 
 #End Region
@@ -1633,6 +1679,24 @@ Public Class EfectosImagen
     End Function
 
     Function Agua(ByVal Imagen As Bitmap) As Bitmap
+        ' efecto agua: cada fila se desplaza hacia los lados según el seno de y
+        Dim amplitud As Integer = 5         ' desplazamiento máximo en pixeles
+        Dim longitudOnda As Integer = 30    ' filas que ocupa una onda completa
+        Dim nuevaImagen As New Bitmap(Imagen.Width, Imagen.Height, System.Drawing.Imaging.PixelFormat.Format32bppArgb)
+        Dim desplazamiento, origenX As Integer
+
+        For y As Integer = 0 To Imagen.Height - 1
+            ' La fila y se mueve a la derecha Round(5 * sin(2 * pi * y / 30)) pixeles: la fila
+            ' 0 no se mueve, la 7 va 5 a la derecha y la 22 va 5 a la izquierda.
+            desplazamiento = CInt(Math.Round(amplitud * Math.Sin(2 * Math.PI * y / longitudOnda)))
+            For x As Integer = 0 To Imagen.Width - 1
+                ' Los pixeles que quedan fuera por un lado repiten el pixel del borde.
+                origenX = Math.Min(Math.Max(x - desplazamiento, 0), Imagen.Width - 1)
+                nuevaImagen.SetPixel(x, y, Imagen.GetPixel(origenX, y))
+            Next
+        Next
+
+        Return nuevaImagen
     End Function
 
     Function Velocidad1(ByVal Imagen As Bitmap) As Bitmap
@@ -1916,7 +1980,7 @@ Public Class EfectosImagen
 
     Function EscalarDibujo(ByVal Imagen As Bitmap) As Bitmap
         Dim nuevaImagen As Bitmap = Nothing
-        Dim modo As String = ""
+        Dim modo As String = "Pixels"
 
         If modo = "Pixels" Then
             ' escalar a un tamaño fijo en pixeles
