@@ -7,7 +7,7 @@ using System.Media;
 using System.Windows.Forms;
 using Cubo.Properties;
 using EfectosImagen;
-using GlassLib.Dwm;
+using static GlassLib.Dwm;
 using USB;
 using Button = System.Windows.Forms.Button;
 using Cursors = System.Windows.Forms.Cursors;
