@@ -48,16 +48,16 @@ namespace Cubo
             switch (Convert.ToInt32(b.AccessibleName))
             {
                 case 1:
-                    b.Image = Cubo.Properties.Resources.Gnome_Document_New_32;
+                    b.Image = global::Cubo.Properties.Resources.Gnome_Document_New_32;
                     break;
                 case 2:
-                    b.Image = Cubo.Properties.Resources.Gnome_Edit_Select_All_32;
+                    b.Image = global::Cubo.Properties.Resources.Gnome_Edit_Select_All_32;
                     break;
                 case 3:
-                    b.Image = Cubo.Properties.Resources.Gnome_User_Trash_Full_32;
+                    b.Image = global::Cubo.Properties.Resources.Gnome_User_Trash_Full_32;
                     break;
                 case 4:
-                    b.Image = Cubo.Properties.Resources.Glade_3_32;
+                    b.Image = global::Cubo.Properties.Resources.Glade_3_32;
                     break;
                 default:
                     break;

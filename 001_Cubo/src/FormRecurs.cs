@@ -47,16 +47,16 @@ namespace Cubo
             switch (Convert.ToInt32(b.AccessibleName))
             {
                 case 1:
-                    b.Image = Cubo.Properties.Resources.Gnome_Drive_Optical_32;
+                    b.Image = global::Cubo.Properties.Resources.Gnome_Drive_Optical_32;
                     break;
                 case 2:
-                    b.Image = Cubo.Properties.Resources.Gnome_Document_Save_As_32;
+                    b.Image = global::Cubo.Properties.Resources.Gnome_Document_Save_As_32;
                     break;
                 case 3:
-                    b.Image = Cubo.Properties.Resources.Gnome_Edit_Delete_32;
+                    b.Image = global::Cubo.Properties.Resources.Gnome_Edit_Delete_32;
                     break;
                 case 4:
-                    b.Image = Cubo.Properties.Resources.Glade_3_32;
+                    b.Image = global::Cubo.Properties.Resources.Glade_3_32;
                     break;
                 default:
                     break;

@@ -139,8 +139,7 @@ namespace Cubo
 				}
 				else
 				{
-					DirectoryInfo dic = new DirectoryInfo(newsinc.RutaUSB);
-					newsinc.RutaUSB="\\Cubix\\sincs\\" + dic.Name;
+					// newsinc keeps the path the dialog gave, so GuardaSinc copies a new USB folder.
 					GuardaSinc(newsinc);
 				}
 			}
