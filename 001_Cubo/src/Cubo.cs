@@ -131,6 +131,7 @@ namespace Cubo
             try
             {
                 var audio = new SoundPlayer(Application.StartupPath + @"\Cubix\sounds\on.wav");
+                audio.Load();
                 audio.Play();
             }
             catch
@@ -283,11 +284,13 @@ namespace Cubo
                     BtnNotas.Enabled = true;
                     try
                     {
-                        var audio = new SoundPlayer(Application.StartupPath + @"\Cubix\sounds\aviso.wav");
-                        audio.Play();
-                        // Inside the same try as the sound, so a sound failure also skips
-                        // Flip3D.Enter.
+                        // Before the sound, so a missing sound does not skip Flip 3D.
                         Flip3D.Enter();
+                        var audio = new SoundPlayer(Application.StartupPath + @"\Cubix\sounds\aviso.wav");
+                        // Load throws here when the file is missing; Play alone would throw on a
+                        // pool thread under Mono, past this catch.
+                        audio.Load();
+                        audio.Play();
                     }
                     catch
                     {

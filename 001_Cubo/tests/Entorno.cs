@@ -48,6 +48,17 @@ namespace Cubo.Tests
             return ruta;
         }
 
+        static readonly BindingFlags Todo = BindingFlags.Instance | BindingFlags.NonPublic | BindingFlags.Public;
+
+        /// <summary>Lee un campo, aunque sea privado.</summary>
+        public static T Campo<T>(object o, string nombre) { return (T)o.GetType().GetField(nombre, Todo).GetValue(o); }
+
+        /// <summary>Llama a un manejador de eventos, aunque sea privado, con el remitente dado.</summary>
+        public static void Llamar(object o, string metodo, object remitente = null, EventArgs e = null)
+        {
+            o.GetType().GetMethod(metodo, Todo).Invoke(o, new object[] { remitente, e ?? EventArgs.Empty });
+        }
+
         /// <summary>
         /// Lanza el Click de un control como lo haria el usuario; PerformClick no hace nada en un
         /// control que no se esta mostrando.

@@ -2,10 +2,10 @@ using System;
 using System.Diagnostics;
 using System.IO;
 using System.Linq;
-using System.Reflection;
 using System.Threading;
 using System.Windows.Forms;
 using Xunit;
+using static Cubo.Tests.Entorno;
 
 namespace Cubo.Tests
 {
@@ -35,20 +35,10 @@ namespace Cubo.Tests
             else File.Delete(Autorun);
         }
 
-        static T Campo<T>(object o, string nombre)
-        {
-            return (T)o.GetType().GetField(nombre, BindingFlags.Instance | BindingFlags.NonPublic).GetValue(o);
-        }
-
-        static void Llamar(object o, string metodo, params object[] args)
-        {
-            o.GetType().GetMethod(metodo, BindingFlags.Instance | BindingFlags.NonPublic).Invoke(o, args);
-        }
-
         static Config Guardar(string titulo, bool avisos)
         {
             Config confi = new Config();
-            Llamar(confi, "Config_Load", confi, EventArgs.Empty);
+            Llamar(confi, "Config_Load", confi);
             Campo<TextBox>(confi, "TxtTitulo").Text = titulo;
             Campo<CheckBox>(confi, "ChkAvisos").Checked = avisos;
             Entorno.Pulsar(Campo<Button>(confi, "BtnGuardar"));
@@ -83,7 +73,7 @@ namespace Cubo.Tests
 
             // Cubo_Load lee el titulo y, con el aviso puesto, arranca el temporizador de Notas.
             Cubo cubo = new Cubo();
-            Llamar(cubo, "Cubo_Load", cubo, EventArgs.Empty);
+            Llamar(cubo, "Cubo_Load", cubo);
             Assert.Equal("Mi Cubo", Campo<Label>(cubo, "Titulo").Text);
             Esperar(15000, () => Abiertos().Length > 0);
             Assert.Equal("Dentista", Assert.Single(Abiertos()).Controls["Titulo"].Text);
@@ -99,7 +89,7 @@ namespace Cubo.Tests
             string[] antes = { "[autorun]", "open=Otro.exe", "icon=x.ico", "label=Viejo", "a", "b", "c", "d", "e", "[Cubo]", "notas=1", "car=2" };
             File.WriteAllLines(Autorun, antes);
             Config confi = new Config();
-            Llamar(confi, "Config_Load", confi, EventArgs.Empty);
+            Llamar(confi, "Config_Load", confi);
             Assert.Equal("Viejo", Campo<TextBox>(confi, "TxtTitulo").Text);
             Assert.True(Campo<CheckBox>(confi, "ChkAvisos").Checked);
 
@@ -112,7 +102,7 @@ namespace Cubo.Tests
             Assert.Equal(antes, despues);
 
             Cubo cubo = new Cubo();
-            Llamar(cubo, "Cubo_Load", cubo, EventArgs.Empty);
+            Llamar(cubo, "Cubo_Load", cubo);
             Assert.Equal("Nuevo = título", Campo<Label>(cubo, "Titulo").Text);
             cubo.Dispose();
         }
@@ -126,12 +116,12 @@ namespace Cubo.Tests
             int focos = 0;
             notas.Foco += delegate { focos++; };
 
-            Llamar(notas, "Time_tick", null, EventArgs.Empty);
+            Llamar(notas, "Time_tick");
             Avisos av = Assert.Single(Abiertos());
             Assert.Equal(new[] { "Hoy", Hoy, "comprar pan" }, new[] { "Titulo", "Fecha", "Descripcion" }.Select(c => av.Controls[c].Text));
             Assert.Equal(1, focos);
 
-            Llamar(notas, "Time_tick", null, EventArgs.Empty);
+            Llamar(notas, "Time_tick");
             Assert.Single(Abiertos());
             Assert.Equal(1, focos);
 

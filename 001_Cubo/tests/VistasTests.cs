@@ -2,9 +2,9 @@ using System;
 using System.Collections.Generic;
 using System.IO;
 using System.Linq;
-using System.Reflection;
 using System.Windows.Forms;
 using Xunit;
+using static Cubo.Tests.Entorno;
 
 namespace Cubo.Tests
 {
@@ -19,15 +19,6 @@ namespace Cubo.Tests
         public void Dispose()
         {
             foreach (Form f in Application.OpenForms.Cast<Form>().ToArray()) f.Dispose();
-        }
-
-        static readonly BindingFlags Todo = BindingFlags.Instance | BindingFlags.NonPublic | BindingFlags.Public;
-
-        static T Campo<T>(object o, string nombre) { return (T)o.GetType().GetField(nombre, Todo).GetValue(o); }
-
-        static void Llamar(object o, string metodo, object arg = null)
-        {
-            o.GetType().GetMethod(metodo, Todo).Invoke(o, new object[] { arg, EventArgs.Empty });
         }
 
         /// <summary>
