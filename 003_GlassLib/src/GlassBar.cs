@@ -721,6 +721,22 @@ namespace GlassLib
                 // Hack
                 if (!(indxFirst > 0)) indxFirst = 1;
                 int cIndex = 0, cxChildren = 0, cI = 0;
+                if (ShowMainCommandButton)
+                {
+                    // The left side button, main button and right side button take the indices
+                    // after the shown items left of the center (all shown items when none goes
+                    // right), so they sit between the left and right items in keyboard order.
+                    int cLeft = Math.Min(indxFirst, cItems);
+                    m_gbiMainCmd.Index = cLeft + 1;
+                    m_gbiMainCmd.Eligble = true;
+                    if (ShowSecondaryCommandButtons)
+                    {
+                        m_gbiSecBtnLeft.Index = cLeft;
+                        m_gbiSecBtnRight.Index = cLeft + 2;
+                        m_gbiSecBtnLeft.Eligble = true;
+                        m_gbiSecBtnRight.Eligble = true;
+                    }
+                }
                 for (; cI < Items.Count; cI++)
                 {
                     // Items that did not fit are marked not eligible, so hit testing and keyboard
@@ -736,25 +752,7 @@ namespace GlassLib
                         }
                         else
                         {
-                            if (indxFirst == cI)
-                            {
-                                if (ShowMainCommandButton)
-                                {
-                                    // The left side button, main button and right side button take
-                                    // the indices cIndex, cIndex+1 and cIndex+2. This places them
-                                    // between the left and right items in keyboard order.
-                                    m_gbiMainCmd.Index = cIndex + 1;
-                                    m_gbiMainCmd.Eligble = true;
-                                    if (ShowSecondaryCommandButtons)
-                                    {
-                                        m_gbiSecBtnLeft.Index = cIndex;
-                                        m_gbiSecBtnRight.Index = cIndex + 2;
-                                        m_gbiSecBtnLeft.Eligble = true;
-                                        m_gbiSecBtnRight.Eligble = true;
-                                    }
-                                }
-                                cxChildren = 0;
-                            }
+                            if (indxFirst == cI) cxChildren = 0;
                             Items[cI].Location = new Point(cxLeft + (cxHalfSelection + cxCW +
                                 (cxSpecials / 2) + (2 * Renderer.SeparatorWidth)) + cxChildren, cyChildren);
                             // Items right of the center are shifted by the number of center

@@ -206,6 +206,30 @@ namespace GlassLib.Tests
                 Assert.Equal(new[] { items[0], items[3], items[0] }, bar.Clicked);
             }
         }
+
+        [Fact]
+        public void NarrowedUntilNoItemFits_KeyboardMovesAmongCenterButtons_WideningBringsItemsBack()
+        {
+            GlassBarItem[] items = MakeItems(6);
+            using (DrivenBar bar = new DrivenBar(600, items))
+            {
+                bar.ShowMainCommandButton = true;
+                bar.ShowSecondaryCommandButtons = true;
+                bar.MainButtonText = "Start";
+                bar.LeftButtonText = "Back";
+                bar.RightButtonText = "Forward";
+                bar.Repaint();
+                Assert.Equal(9, bar.TabThrough().Count);
+
+                bar.Form.ClientSize = new Size(250, 120);
+                bar.Repaint();
+                Assert.Equal(new[] { "Back", "Start", "Forward" }, bar.TabThrough().ConvertAll(item => item.Text));
+
+                bar.Form.ClientSize = new Size(600, 120);
+                bar.Repaint();
+                Assert.Equal(9, bar.TabThrough().Count);
+            }
+        }
         #endregion
 
         #region Items
