@@ -1,6 +1,3 @@
-Imports System.Drawing
-Imports System.IO
-
 ' Aplica un efecto de EfectosImagen a una imagen:
 '   Example.exe <efecto> <entrada.png> <salida.png> [argumento entero]
 Module Program
@@ -20,11 +17,8 @@ Module Program
             Return 1
         End If
         Try
-            ' Se copia a 32 bits por pixel para que GetPixel/SetPixel y LockBits funcionen.
-            Dim imagen As Bitmap
-            Using original As Image = Image.FromFile(args(1))
-                imagen = New Bitmap(original)
-            End Using
+            ' Se carga del archivo: en Mono, RotateFlip no voltea una copia hecha con New Bitmap(imagen).
+            Dim imagen As New Bitmap(args(1))
             Dim argumentos As New List(Of Object) From {imagen}
             If args.Length > 3 Then argumentos.Add(CInt(args(3)))
             Dim resultado As Bitmap = efecto.Invoke(New EfectosImagen.EfectosImagen(), argumentos.ToArray())

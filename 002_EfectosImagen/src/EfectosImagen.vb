@@ -1604,8 +1604,8 @@ Public Class EfectosImagen
 #Region "Varios Efectos"
 
     Function InvertirColores(ByVal Imagen As Bitmap) As Bitmap
-        ' Invertir los colores es el efecto Negativo: cada canal pasa a 255 - v, el alfa se
-        ' conserva y la imagen de entrada no cambia.
+        ' Invertir los colores es el efecto Negativo: en un pixel opaco cada canal pasa a
+        ' 255 - v (uno semitransparente se mezcla con su copia) y la imagen de entrada no cambia.
         Return Negativo(Imagen)
     End Function
 

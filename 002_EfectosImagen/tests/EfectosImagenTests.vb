@@ -1,7 +1,3 @@
-Imports System.Drawing
-Imports System.Drawing.Imaging
-Imports Xunit
-
 ' Una prueba por familia de efectos, sobre imagenes pequeñas creadas aqui, comprobando lo que
 ' prometen los comentarios de cada efecto.
 Public Class EfectosImagenTests
@@ -279,7 +275,16 @@ Public Class EfectosImagenTests
         Dim s = ef.Sesgar(img)
         Igual(0, 0, 255, s.GetPixel(0, 0))
         Igual(255, 0, 0, s.GetPixel(20, 20))
-        Igual(0, 0, 255, ef.Skewing(Lleno(200, 200, Color.Blue)).GetPixel(10, 10))
+        ' Skewing: las filas 0 a 49 pasan a la banda de y = 90 a 95; fuera del paralelogramo queda la copia.
+        Dim sk = Lleno(200, 200, Color.Red)
+        For y = 0 To 49
+            For x = 0 To 199
+                sk.SetPixel(x, y, Color.Blue)
+            Next
+        Next
+        sk = ef.Skewing(sk)
+        Igual(0, 0, 255, sk.GetPixel(130, 92))
+        Igual(0, 0, 255, sk.GetPixel(10, 10))
         Igual(100, 0, 200, ef.Shear(Lleno(2, 2, Color.FromArgb(0, 0, 200))).GetPixel(1, 1))
         ' EscalarDibujo lleva la imagen a 400x300: la columna x sale de la columna x / 10.
         Dim esc = Lleno(40, 30, Color.Red)
