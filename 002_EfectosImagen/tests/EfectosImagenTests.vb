@@ -5,7 +5,11 @@ Public Class EfectosImagenTests
     Private ReadOnly ef As New EfectosImagen.EfectosImagen()
 
     Private Shared Function Lleno(ancho As Integer, alto As Integer, c As Color) As Bitmap
-        Dim bmp As New Bitmap(ancho, alto, PixelFormat.Format32bppArgb)
+        Return Pintar(New Bitmap(ancho, alto, PixelFormat.Format32bppArgb), ancho, alto, c)
+    End Function
+
+    ' Pinta de c el rectangulo de ancho x alto en la esquina superior izquierda de bmp.
+    Private Shared Function Pintar(bmp As Bitmap, ancho As Integer, alto As Integer, c As Color) As Bitmap
         For y As Integer = 0 To alto - 1
             For x As Integer = 0 To ancho - 1
                 bmp.SetPixel(x, y, c)
@@ -43,12 +47,7 @@ Public Class EfectosImagenTests
         Igual(0, 0, 255, ef.VoltearVertical(v).GetPixel(0, 0))
 
         ' Girar 180 grados sobre el centro deja la mitad izquierda roja a la derecha.
-        Dim g = Lleno(8, 8, Color.Blue)
-        For y = 0 To 7
-            For x = 0 To 3
-                g.SetPixel(x, y, Color.Red)
-            Next
-        Next
+        Dim g = Pintar(Lleno(8, 8, Color.Blue), 4, 8, Color.Red)
         Dim girada = ef.Girar(g, 180)
         Assert.NotSame(g, girada)
         Igual(0, 0, 255, girada.GetPixel(1, 4))
@@ -276,13 +275,7 @@ Public Class EfectosImagenTests
         Igual(0, 0, 255, s.GetPixel(0, 0))
         Igual(255, 0, 0, s.GetPixel(20, 20))
         ' Skewing: las filas 0 a 49 pasan a la banda de y = 90 a 95; fuera del paralelogramo queda la copia.
-        Dim sk = Lleno(200, 200, Color.Red)
-        For y = 0 To 49
-            For x = 0 To 199
-                sk.SetPixel(x, y, Color.Blue)
-            Next
-        Next
-        sk = ef.Skewing(sk)
+        Dim sk = ef.Skewing(Pintar(Lleno(200, 200, Color.Red), 200, 50, Color.Blue))
         Igual(0, 0, 255, sk.GetPixel(130, 92))
         Igual(0, 0, 255, sk.GetPixel(10, 10))
         Igual(100, 0, 200, ef.Shear(Lleno(2, 2, Color.FromArgb(0, 0, 200))).GetPixel(1, 1))
