@@ -33,6 +33,9 @@ namespace Cubo
                 this.TbCarpetaPC.Text = sinc.RutaPC;
                 this.TbCarpetaUSB.Text = sinc.RutaUSB;
                 this.CbModo.SelectedItem = sinc.Modo;
+                // As in NuevoEditarRecur, the folders stay fixed in edit mode.
+                this.BtnCarpetaPC.Enabled = false;
+                this.BtnCarpetaUSB.Enabled = false;
             }
             // Sincs.EditarSinc busca la sincronización antigua por sus cuatro campos.
             this.oldSinc = sinc;

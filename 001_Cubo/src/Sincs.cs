@@ -139,7 +139,8 @@ namespace Cubo
 				}
 				else
 				{
-					// newsinc keeps the path the dialog gave, so GuardaSinc copies a new USB folder.
+					DirectoryInfo dic = new DirectoryInfo(newsinc.RutaUSB);
+					newsinc.RutaUSB="\\Cubix\\sincs\\" + dic.Name;
 					GuardaSinc(newsinc);
 				}
 			}

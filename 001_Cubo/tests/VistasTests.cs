@@ -99,34 +99,37 @@ namespace Cubo.Tests
         [Fact]
         public void Notas_SeAñadenEditanYBorranDesdeLaVista()
         {
+            new Notas().GuardaNota(new Nota { Nombre = "Otra", Fecha = "03/04/2030", Descripcion = "x" });
             FormNotas vista = new FormNotas();
             vista.Show();
             DateTime dia = new DateTime(2030, 5, 1);
+            // El marcado sobrevive a la ida y vuelta por notas.cube.
+            string titulo = "<b>Pan</b> & \"leche\"", descripcion = "a < b > c & 'd' ]]> <!--";
 
             Pulsar(vista, "BtnAñadir", Rellenar<NuevoEditarNotas>(d =>
             {
-                Campo<TextBox>(d, "TbTituloNota").Text = "Dentista";
+                Campo<TextBox>(d, "TbTituloNota").Text = titulo;
                 Campo<DateTimePicker>(d, "DtpFecha").Value = dia;
-                Campo<TextBox>(d, "TbDescripcionNota").Text = "Revisión";
+                Campo<TextBox>(d, "TbDescripcionNota").Text = descripcion;
             }));
-            ControlNotas nota = Assert.IsType<ControlNotas>(Assert.Single(Lista(vista)));
-            Assert.Equal("Dentista", nota.Boton.Text);
-            Assert.Equal("Revisión", nota.Descripcion.Text);
+            ControlNotas nota = Assert.IsType<ControlNotas>(Lista(vista)[1]);
+            Assert.Equal(new[] { "Otra", titulo }, Lista(vista).Select(c => ((ControlNotas)c).Boton.Text));
+            Assert.Equal(descripcion, nota.Descripcion.Text);
             Assert.Equal(dia, Convert.ToDateTime(nota.Fecha.Text));
 
             Entorno.Pulsar(nota.Boton);
             Pulsar(vista, "BtnModificar", Rellenar<NuevoEditarNotas>(d =>
             {
+                Assert.Equal(titulo, Campo<TextBox>(d, "TbTituloNota").Text);
                 Assert.Equal(dia, Campo<DateTimePicker>(d, "DtpFecha").Value);
                 Campo<TextBox>(d, "TbTituloNota").Text = "Médico";
             }));
-            nota = (ControlNotas)Assert.Single(Lista(vista));
-            Assert.Equal("Médico", nota.Boton.Text);
-            Assert.Equal("Revisión", nota.Descripcion.Text);
+            Assert.Equal(new[] { "Otra", "Médico" }, Lista(vista).Select(c => ((ControlNotas)c).Boton.Text));
+            Assert.Equal(descripcion, ((ControlNotas)Lista(vista)[1]).Descripcion.Text);
 
-            Entorno.Pulsar(nota.Boton);
+            Entorno.Pulsar(((ControlNotas)Lista(vista)[1]).Boton);
             Pulsar(vista, "BtnBorrar", Contestar(DialogResult.Yes));
-            Assert.Empty(Lista(vista));
+            Assert.Equal("Otra", ((ControlNotas)Assert.Single(Lista(vista))).Boton.Text);
             Assert.False(Guardado("notas.cube", "Médico"));
         }
 
@@ -201,30 +204,36 @@ namespace Cubo.Tests
         }
 
         [Fact]
-        public void Sincs_SeEditanConOtraCarpetaUSBYSeBorranDesdeLaVista()
+        public void Sincs_SeEditanYSeBorranDesdeLaVista()
         {
-            string pc = Carpeta("pc", "a.txt"), usb = Carpeta("usb"), otra = Carpeta("otra", "c.txt");
-            new Sincs().GuardaSinc(new Sinc { Nombre = "S", RutaPC = pc, RutaUSB = usb, Modo = "Manual" });
+            string pc = Carpeta("pc", "a.txt"), usb = Carpeta("usb", "b.txt");
+            new Sincs().GuardaSinc(new Sinc { Nombre = "Fotos & <mas>", RutaPC = pc, RutaUSB = usb, Modo = "Manual" });
+            new Sincs().GuardaSinc(new Sinc { Nombre = "Otro", RutaPC = pc, RutaUSB = usb, Modo = "Manual" });
             FormSincs vista = new FormSincs();
             vista.Show();
 
-            Entorno.Pulsar(((ControlSincs)Assert.Single(Lista(vista))).Boton);
+            // Al editar, las carpetas quedan fijas; el nombre y el modo cambian.
+            Entorno.Pulsar(((ControlSincs)Lista(vista)[0]).Boton);
             Pulsar(vista, "BtnModificar", Rellenar<NuevoEditarSinc>(d =>
             {
-                Assert.Equal("Manual", Campo<ComboBox>(d, "CbModo").Text);
-                Campo<TextBox>(d, "TbNombreSinc").Text = "Otra";
-                Campo<TextBox>(d, "TbCarpetaUSB").Text = otra;
+                Assert.Equal("Fotos & <mas>", Campo<TextBox>(d, "TbNombreSinc").Text);
+                Assert.Equal(Application.StartupPath + @"\Cubix\sincs\usb", Campo<TextBox>(d, "TbCarpetaUSB").Text);
+                Assert.False(Campo<Button>(d, "BtnCarpetaPC").Enabled);
+                Assert.False(Campo<Button>(d, "BtnCarpetaUSB").Enabled);
+                Campo<TextBox>(d, "TbNombreSinc").Text = "Fotos 2";
+                Campo<ComboBox>(d, "CbModo").SelectedItem = "PC -> USB";
             }));
-            ControlSincs par = Assert.IsType<ControlSincs>(Assert.Single(Lista(vista)));
-            Assert.Equal("Otra", par.Boton.Text);
-            Assert.True(File.Exists(Path.Combine(Entorno.Sincs, "otra", "c.txt")));
+            Assert.Equal(new[] { "Fotos 2", "Otro" }, Lista(vista).Select(c => ((ControlSincs)c).Boton.Text));
+            Assert.True(Guardado("sincs.cube", @"<rutausb>\Cubix\sincs\usb</rutausb>"));
+            Assert.True(Guardado("sincs.cube", "PC -&gt; USB"));
+            Assert.True(File.Exists(Path.Combine(Entorno.Sincs, "usb", "b.txt")));
 
-            Entorno.Pulsar(par.Boton);
+            Entorno.Pulsar(((ControlSincs)Lista(vista)[1]).Boton);
             Pulsar(vista, "BtnBorrar", Contestar(DialogResult.No));
-            Assert.Single(Lista(vista));
-            Entorno.Pulsar(((ControlSincs)Lista(vista)[0]).Boton);
+            Assert.Equal(2, Lista(vista).Length);
+            Entorno.Pulsar(((ControlSincs)Lista(vista)[1]).Boton);
             Pulsar(vista, "BtnBorrar", Contestar(DialogResult.Yes));
-            Assert.Empty(Lista(vista));
+            Assert.Equal("Fotos 2", ((ControlSincs)Assert.Single(Lista(vista))).Boton.Text);
         }
 
         [Fact]
