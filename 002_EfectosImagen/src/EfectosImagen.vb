@@ -105,6 +105,10 @@ Public Class EfectosImagen
         Dim PX_X As Integer = 1
         Dim PX_Y As Integer = 1
         Dim desde_Y, hasta_Y, desde_X, hasta_X As Integer
+        ' Imagen now names a copy that is only read, and the results go to the caller's
+        ' bitmap, so every mean is taken from the original colours.
+        Dim Destino As Bitmap = Imagen
+        Imagen = Imagen.Clone
 
         ' The one-pixel frame is skipped so that x ± 1 and y ± 1 always stay inside the
         ' bitmap.
@@ -193,11 +197,11 @@ Public Class EfectosImagen
                 verde = Math.Min(Math.Max(verde, 0), 255)
                 azul = Math.Min(Math.Max(azul, 0), 255)
 
-                Imagen.SetPixel(x, y, Color.FromArgb(rojo, verde, azul))
+                Destino.SetPixel(x, y, Color.FromArgb(rojo, verde, azul))
             Next
         Next
 
-        Return Imagen
+        Return Destino
     End Function
 
     Function Desenfocar(ByVal Imagen As Bitmap) As Bitmap
@@ -207,6 +211,9 @@ Public Class EfectosImagen
         Dim z As Integer
         Dim w As Integer
         Dim m As Size = New Size(5, 5)
+        ' The windows are read from an untouched copy, so pixels already blurred are not
+        ' averaged again.
+        Dim Origen As Bitmap = Imagen.Clone
 
         For x = 0 To Imagen.Width - 1
             For y = 0 To Imagen.Height - 1
@@ -216,7 +223,7 @@ Public Class EfectosImagen
                 For z = x - CInt(m.Width / 2) To x + CInt(m.Width / 2)
                     For w = y - CInt(m.Height / 2) To y + CInt(m.Height / 2)
                         If ((z >= 0 And z < Imagen.PhysicalDimension.Width) And (w >= 0 And w < Imagen.PhysicalDimension.Height)) Then
-                            colores.Add(Imagen.GetPixel(z, w))
+                            colores.Add(Origen.GetPixel(z, w))
                         End If
                     Next
                 Next
@@ -248,8 +255,11 @@ Public Class EfectosImagen
         Dim PX_X, PX_Y As Integer
         PX_X = 1
         PX_Y = 1            'cambiar 1 por 3 para el rango
+        ' Pixels are read from an untouched copy and written to Imagen, so the upper-left
+        ' neighbour still holds its original colour.
+        Dim Origen As Bitmap = Imagen.Clone
 
-        With Imagen
+        With Origen
             For y = PX_X To .Height - PX_X - 1
                 For x = PX_Y To .Width - PX_Y - 1
                     ' Red and blue add half of the difference from the upper-left pixel, and
@@ -389,9 +399,9 @@ Public Class EfectosImagen
                     x0 = 0
                 End If
                 ' Blocks that reach the right or bottom edge are shortened. With a width of 10
-                ' and x0 = 8, width becomes 1, and a block shortened to 0 or less is skipped.
+                ' and x0 = 8, width becomes 2, and a block shortened to 0 or less is skipped.
                 If (x0 + width >= Imagen.Width) Then
-                    width = Imagen.Width - x0 - 1
+                    width = Imagen.Width - x0
                 End If
 
                 If (width > 0) Then
@@ -399,7 +409,7 @@ Public Class EfectosImagen
                         y0 = 0
                     End If
                     If (y0 + height >= Imagen.Height) Then
-                        height = Imagen.Height - y0 - 1
+                        height = Imagen.Height - y0
                     End If
 
                     If (height > 0) Then
@@ -437,6 +447,7 @@ Public Class EfectosImagen
             Next
         Next
 
+        grBuffer.Dispose()
         Return Imagen
     End Function
 
@@ -927,6 +938,8 @@ Public Class EfectosImagen
         plumaDeColor.SetColorMatrix(colorMap)
         Dim grafico As Graphics = Graphics.FromImage(nuevaImagen)
         grafico.DrawImage(Imagen, miRectangulo, 0, 0, Imagen.Width, Imagen.Height, GraphicsUnit.Pixel, plumaDeColor)
+        grafico.Dispose()
+        plumaDeColor.Dispose()
 
         Return nuevaImagen
     End Function
@@ -955,6 +968,8 @@ Public Class EfectosImagen
         plumaDeColor.SetColorMatrix(colorMap)
         Dim grafico As Graphics = Graphics.FromImage(nuevaImagen)
         grafico.DrawImage(Imagen, miRectangulo, 0, 0, Imagen.Width, Imagen.Height, GraphicsUnit.Pixel, plumaDeColor)
+        grafico.Dispose()
+        plumaDeColor.Dispose()
 
         Return nuevaImagen
     End Function
@@ -982,6 +997,8 @@ Public Class EfectosImagen
         plumaDeColor.SetColorMatrix(colorMap)
         Dim grafico As Graphics = Graphics.FromImage(nuevaImagen)
         grafico.DrawImage(Imagen, miRectangulo, 0, 0, Imagen.Width, Imagen.Height, GraphicsUnit.Pixel, plumaDeColor)
+        grafico.Dispose()
+        plumaDeColor.Dispose()
 
         Return nuevaImagen
     End Function
@@ -1009,6 +1026,8 @@ Public Class EfectosImagen
         plumaDeColor.SetColorMatrix(colorMap)
         Dim grafico As Graphics = Graphics.FromImage(nuevaImagen)
         grafico.DrawImage(Imagen, miRectangulo, 0, 0, Imagen.Width, Imagen.Height, GraphicsUnit.Pixel, plumaDeColor)
+        grafico.Dispose()
+        plumaDeColor.Dispose()
 
         Return nuevaImagen
     End Function
@@ -1054,6 +1073,7 @@ Public Class EfectosImagen
         Dim grafico As Graphics = Graphics.FromImage(Imagen)
         grafico.DrawImage(Imagen, New Rectangle(0, 0, Imagen.Width, Imagen.Height), 0, 0, Imagen.Width, Imagen.Height, GraphicsUnit.Pixel, plumaDeColor)
         grafico.Dispose()
+        plumaDeColor.Dispose()
 
         Return Imagen
     End Function
@@ -1084,6 +1104,8 @@ Public Class EfectosImagen
 
         gNegatives.SetColorMatrix(matrizFinal, System.Drawing.Imaging.ColorMatrixFlag.Default, System.Drawing.Imaging.ColorAdjustType.Default)
         gráficos.DrawImage(Imagen, New Rectangle(0, 0, Imagen.Width, Imagen.Height), 0, 0, Imagen.Width, Imagen.Height, GraphicsUnit.Pixel, gNegatives)
+        gráficos.Dispose()
+        gNegatives.Dispose()
 
         Return nuevaImagen
     End Function
@@ -1293,7 +1315,7 @@ Public Class EfectosImagen
         Dim Radios As Double = (Grados * Math.PI) / 180
 
         Dim ejeRojo() As Single = {Math.Cos(Radios), Math.Sin(Radios), 0, 0, 0}
-        Dim ejeVerde() As Single = {-Math.Sin(Radios), -Math.Cos(Radios), 0, 0, 0}
+        Dim ejeVerde() As Single = {-Math.Sin(Radios), Math.Cos(Radios), 0, 0, 0}
         Dim ejeAzul() As Single = {0.5, 0, 1, 0, 0}
         Dim ejeAlpha() As Single = {0, 0, 0, 1, 0}
         Dim otroEje() As Single = {0, 0, 0, 0, 1}
@@ -1848,18 +1870,17 @@ Public Class EfectosImagen
         Dim Scan0 As IntPtr
         Dim rectangulo As New Rectangle(0, 0, Imagen.Width, Imagen.Height)
 
-        bmData = Imagen.LockBits(rectangulo, ImageLockMode.ReadWrite, Imagen.PixelFormat)
+        bmData = Imagen.LockBits(rectangulo, ImageLockMode.ReadWrite, PixelFormat.Format32bppArgb)
         Scan0 = bmData.Scan0
-        ' Stepping by 3 from byte 2 lands on the red byte of every pixel only for a 24bpp
-        ' layout (B, G, R) whose stride is exactly Width * 3. Rows are padded to a multiple of
-        ' 4 bytes, so a width of 4 gives a 12-byte stride with no gap, but a width of 5 gives
-        ' 15 bytes padded to 16, and the positions shift from the second row on.
+        ' The bits are locked as 32bpp ARGB whatever the image's format, so every pixel is 4
+        ' bytes (B, G, R, A) and a row is exactly Width * 4 bytes with no padding. Stepping by
+        ' 4 from byte 2 therefore lands on the red byte of every pixel.
         bytes = bmData.Stride * Imagen.Height
         Dim valores(bytes - 1) As Byte
         Marshal.Copy(Scan0, valores, 0, bytes)
 
         ' fijar el canal rojo de cada pixel
-        For i As Integer = 2 To valores.Length - 1 Step 3
+        For i As Integer = 2 To valores.Length - 1 Step 4
             valores(i) = 55
         Next
 

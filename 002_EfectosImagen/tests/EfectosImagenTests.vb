@@ -79,15 +79,26 @@ Public Class EfectosImagenTests
         Assert.Same(s, ef.Suavizar(s))
         Igual(111, 111, 111, s.GetPixel(1, 1))
 
-        ' Agudizar: rojo 100 con 60 arriba a la izquierda da 120.
-        Dim a = Lleno(3, 3, Color.FromArgb(60, 0, 0))
+        ' Agudizar: rojo 100 con 60 arriba a la izquierda da 120; el pixel siguiente en
+        ' diagonal usa el 100 original: 60 + 0.5 * (60 - 100) = 40.
+        Dim a = Lleno(4, 4, Color.FromArgb(60, 0, 0))
         a.SetPixel(1, 1, Color.FromArgb(100, 0, 0))
         Igual(120, 0, 0, ef.Agudizar(a).GetPixel(1, 1))
+        Igual(40, 0, 0, a.GetPixel(2, 2))
 
         ' Desenfocar promedia la ventana 5x5, tambien la fila y columna 0.
         Dim d = Lleno(3, 3, Color.White)
         d.SetPixel(0, 0, Color.Black)
         Assert.True(ef.Desenfocar(d).GetPixel(0, 0).R < 255)
+
+        ' Suavizar y Desenfocar leen los colores originales: un punto claro se reparte igual
+        ' arriba a la izquierda y abajo a la derecha.
+        For Each f In {New Func(Of Bitmap, Bitmap)(AddressOf ef.Suavizar), AddressOf ef.Desenfocar}
+            Dim p = Lleno(5, 5, Gris(0))
+            p.SetPixel(2, 2, Gris(180))
+            Dim r = f(p)
+            Assert.Equal(r.GetPixel(1, 1).ToArgb(), r.GetPixel(3, 3).ToArgb())
+        Next
     End Sub
 
     <Fact>
@@ -213,15 +224,16 @@ Public Class EfectosImagenTests
         Igual(150, 59, 32, ef.Luminosidad(Lleno(2, 2, Gris(50))).GetPixel(0, 0))
         Igual(255, 255, 165, ef.Luminosidad(Lleno(2, 2, Color.White)).GetPixel(0, 0))
 
-        ' Noche fija el rojo a 55 en una imagen de 24 bits de ancho 4.
-        Dim noche As New Bitmap(4, 2, PixelFormat.Format24bppRgb)
-        For y = 0 To 1
-            For x = 0 To 3
-                noche.SetPixel(x, y, Color.FromArgb(200, 10, 20))
-            Next
+        ' RotacionDeColor con 0 grados deja igual un color sin azul.
+        Igual(10, 100, 0, ef.RotacionDeColor(Lleno(2, 2, Color.FromArgb(10, 100, 0)), 0).GetPixel(0, 0))
+
+        ' Noche fija el rojo a 55 en una imagen de 24 bits de ancho 5 y en una de 32 bits.
+        For Each pf In {PixelFormat.Format24bppRgb, PixelFormat.Format32bppArgb}
+            Dim noche = Pintar(New Bitmap(5, 2, pf), 5, 2, Color.FromArgb(200, 10, 20))
+            ef.Noche(noche)
+            Igual(55, 10, 20, noche.GetPixel(1, 0))
+            Igual(55, 10, 20, noche.GetPixel(4, 1))
         Next
-        ef.Noche(noche)
-        Igual(55, 10, 20, noche.GetPixel(3, 1))
     End Sub
 
     <Fact>
