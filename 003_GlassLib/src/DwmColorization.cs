@@ -109,7 +109,8 @@ namespace GlassLib
 		/// <returns>Object's hash code.</returns>
 		public override int GetHashCode()
 		{
-			return base.GetHashCode();
+			// Built from the values Equals compares, so equal instances hash alike.
+			return m_crColor.GetHashCode() ^ m_fOpaqueBlend.GetHashCode();
 		}
 
 		/// <summary>

@@ -124,8 +124,21 @@ namespace GlassLib
             if (e.CompositionEnabled)
             {
                 // Re-registers with the stored target; after Unregister the target is zero, so
-                // nothing is re-created.
-                if (m_hwndDest != IntPtr.Zero) Register(m_hwndDest);
+                // nothing is re-created. The new thumbnail is given the stored values again; the
+                // rectangles only if an earlier thumbnail set them, else Register's defaults stay.
+                if (m_hwndDest != IntPtr.Zero)
+                {
+                    DwmRect rcSrc = m_rcSrc, rcDest = m_rcDest;
+                    Register(m_hwndDest);
+                    if (rcDest.Width != 0)
+                    {
+                        SourceRectangle = rcSrc;
+                        TargetRectangle = rcDest;
+                    }
+                    ClientAreaOnly = m_fClientAreaOnly;
+                    Visible = m_fVisible;
+                    Opacity = m_flOpacity;
+                }
             }
             else m_hThumb = IntPtr.Zero;
         }

@@ -559,6 +559,8 @@ namespace GlassLib
                 m_frmParent.Activated -= OnActivateChanged;
                 m_frmParent.Deactivate -= OnActivateChanged;
                 Dwm.Events[m_frmParent].MarginsChanged -= OnMarginsChanged;
+                Dwm.Events[m_frmParent].CompositionChanged -= OnCompositionChanged;
+                Dwm.Events[m_frmParent].NonClientRenderingChanged -= OnCompositionChanged;
             }
             m_frmParent = GlassLib.Controls.Helper.GetParentForm(this);
             if (m_frmParent != null)
@@ -566,6 +568,13 @@ namespace GlassLib
                 m_frmParent.Activated += OnActivateChanged;
                 m_frmParent.Deactivate += OnActivateChanged;
                 Dwm.Events[m_frmParent].MarginsChanged += OnMarginsChanged;
+                // OnLoad subscribes the first form; a bar moved after loading follows its new one.
+                if (m_fLoaded)
+                {
+                    Dwm.Events[m_frmParent].AddHandlers();
+                    Dwm.Events[m_frmParent].CompositionChanged += OnCompositionChanged;
+                    Dwm.Events[m_frmParent].NonClientRenderingChanged += OnCompositionChanged;
+                }
             }
         }
 
@@ -578,9 +587,9 @@ namespace GlassLib
         private void OnMarginsChanged(object sender, DwmEventArgs e)
         {
             DwmMargins margins = Dwm.Glass[m_frmParent].Margins;
-            // Only the bottom margin is enforced, and only when something shrinks it below this
-            // control's height.
-            if (margins.BottomHeight < Height)
+            // Only the bottom margin is enforced, only for a bar docked at the bottom, and only
+            // when something shrinks it below this control's height.
+            if (Dock == DockStyle.Bottom && margins.BottomHeight < Height)
             {
                 margins.BottomHeight = Height;
                 Dwm.Glass[m_frmParent].Margins = margins;
@@ -1246,14 +1255,15 @@ namespace GlassLib
             get { return tmrLoadingAnim.Enabled; }
             set
             {
-                if (tmrLoadingAnim.Enabled != value)
+                // Enabling again while the image still slides out turns it back where it is.
+                if (tmrLoadingAnim.Enabled != value || (value && m_iMultiplier < 0))
                 {
                     if (value)
                     {
-                        // The animation starts fully off the left edge and slides right 5 px per
-                        // tick. With a 16 px strip it goes -16, -11, … , 14, then clamps at 15 on
-                        // the seventh tick.
-                        m_cxLoadingAnimOffset = -Renderer.AnimationStrip.Width;
+                        // A stopped animation starts fully off the left edge and slides right 5 px
+                        // per tick. With a 16 px strip it goes -16, -11, … , 14, then clamps at 15
+                        // on the seventh tick.
+                        if (!tmrLoadingAnim.Enabled) m_cxLoadingAnimOffset = -Renderer.AnimationStrip.Width;
                         tmrLoadingAnim.Enabled = value;
                         m_iMultiplier = 1;
                     }
@@ -1509,7 +1519,9 @@ namespace GlassLib
                 else
                 {
                     if (internalIndex == 32767) internalIndex = iItems.Count - 1;
-                    for (int i = internalIndex; i >= 0; i--)
+                    // A cue left on an item that no longer fits has an index past the list, so
+                    // the scan starts at the last shown item.
+                    for (int i = Math.Min(internalIndex, iItems.Count - 1); i >= 0; i--)
                         if (iItems[i].CanFocus && iItems[i].Index <= internalIndex) return iItems[i];
                 }
             }

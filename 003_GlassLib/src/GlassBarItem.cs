@@ -125,6 +125,15 @@ namespace GlassLib
         }
 
         /// <summary>
+        /// Releases the transition timer with the item.
+        /// </summary>
+        protected override void Dispose(bool disposing)
+        {
+            if (disposing) m_tmrTransition.Dispose();
+            base.Dispose(disposing);
+        }
+
+        /// <summary>
         /// Accesses the client origin of the item. This value is determined upon determination of
         /// the best layout when an item is added to a GlassBar.
         /// </summary>
@@ -222,7 +231,13 @@ namespace GlassLib
                     //
 
                     if (IsSeparator) m_rClientRect.Width = 3;
-                    else Icon = Icon;
+                    else
+                    {
+                        // An owned item starts again from its background width, as Owner sets it.
+                        if (m_gbOwner != null && m_gbOwner.Renderer != null)
+                            m_rClientRect.Width = m_gbOwner.Renderer.MeasureItemBackground(Kind).Width;
+                        Icon = Icon;
+                    }
                 }
             }
         }
@@ -271,7 +286,9 @@ namespace GlassLib
                     if (Owner != null && Owner.UseAnimations)
                     {
                         // Without animations the timer stays off and Draw paints only the current
-                        // state at full opacity.
+                        // state at full opacity. A new fade starts from its own end; one already
+                        // running goes on from where it is.
+                        if (!m_tmrTransition.Enabled) m_flOpacity = m_fReverseAnim ? 1 : 0;
                         m_tmrTransition.Enabled = true;
                     }
 
@@ -316,10 +333,10 @@ namespace GlassLib
                     // The width changes to 3, so the whole bar is repainted, not just this item.
                     AlertChanged(false);
                 }
-                else
+                else if (IsSeparator)
                 {
                     // This restores the caption saved when the item became a separator, which is
-                    // an empty string if it never was one.
+                    // an empty string if its caption was set to "-" directly.
                     Text = m_strOldText;
                 }
             }
@@ -421,7 +438,18 @@ namespace GlassLib
                     m_gbOwner = value;
 
                     if (m_gbOwner != null && m_gbOwner.Renderer != null )
+                    {
                         m_rClientRect.Size = m_gbOwner.Renderer.MeasureItemBackground(Kind);
+                        // A separator keeps its 3-pixel width and a larger icon its size, as Text
+                        // and Icon set them.
+                        if (IsSeparator) m_rClientRect.Width = 3;
+                        else if (m_imgIcon != null)
+                        {
+                            if (Kind == GlassBarItemKind.PrimaryCommand && m_imgIcon.Height > m_rClientRect.Height)
+                                m_rClientRect.Height = m_imgIcon.Height;
+                            if (m_imgIcon.Width > m_rClientRect.Width) m_rClientRect.Width = m_imgIcon.Width;
+                        }
+                    }
                 }
             }
         }

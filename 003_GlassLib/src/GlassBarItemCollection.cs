@@ -168,6 +168,19 @@ namespace GlassLib
 			AlertChanged();
 		}
 
+		/// <summary>
+		/// Clears owners, as OnRemoveComplete does; the items are still in the list here.
+		/// </summary>
+		protected override void OnClear()
+		{
+			base.OnClear();
+
+			if (!m_fTest)
+			{
+                foreach (GlassBarItem item in InnerList) item.Owner = null;
+			}
+		}
+
 		protected override void OnClearComplete()
 		{
 			base.OnClearComplete();
@@ -177,6 +190,14 @@ namespace GlassLib
 		protected override void OnSetComplete(int index, object oldValue, object newValue)
 		{
 			base.OnSetComplete(index, oldValue, newValue);
+
+			// As on insert and remove: the new item takes the owner and the replaced one loses it.
+			if (!m_fTest)
+			{
+                ((GlassBarItem)oldValue).Owner = null;
+                ((GlassBarItem)newValue).Owner = m_gbOwner;
+			}
+
 			AlertChanged();
 		}
 		

@@ -230,19 +230,42 @@ namespace GlassLib.Tests
                 Assert.Equal(9, bar.TabThrough().Count);
             }
         }
+
+        [Fact]
+        public void CueOnAnItemThatNoLongerFits_LeftMovesToTheLastShownItem()
+        {
+            GlassBarItem[] items = MakeItems(8);
+            using (DrivenBar bar = new DrivenBar(400, items))
+            {
+                bar.MinimumButtons = 0;
+                foreach (GlassBarItem item in items) Assert.True(bar.Key(Keys.Tab));
+                bar.Form.ClientSize = new Size(200, 120);
+                bar.Repaint();
+                Assert.True(bar.Key(Keys.Left));
+                bar.Key(Keys.Space);
+                GlassBarItem clicked = bar.Clicked[0];
+                Assert.False(bar.Key(Keys.Tab));
+                List<GlassBarItem> shown = bar.TabThrough();
+                Assert.InRange(shown.Count, 1, items.Length - 1);
+                Assert.Same(shown[shown.Count - 1], clicked);
+            }
+        }
         #endregion
 
         #region Items
         [Fact]
-        public void Collection_SetsOwnerOnAddAndClearsItOnRemove()
+        public void Collection_SetsOwnerOnAddAndSet_ClearsItOnRemoveAndReplace()
         {
             using (DrivenBar bar = new DrivenBar(300))
             {
-                GlassBarItem item = new GlassBarItem("A");
+                GlassBarItem item = new GlassBarItem("A"), other = new GlassBarItem("B");
                 bar.Items.Add(item);
                 Assert.Same(bar, item.Owner);
-                bar.Items.Remove(item);
+                bar.Items[0] = other;
+                Assert.Same(bar, other.Owner);
                 Assert.Null(item.Owner);
+                bar.Items.Remove(other);
+                Assert.Null(other.Owner);
             }
         }
 
@@ -256,6 +279,31 @@ namespace GlassLib.Tests
             Assert.False(item.CanFocus);
             item.IsSeparator = false;
             Assert.Equal("Save", item.Text);
+            // An item that never was a separator keeps its text.
+            item = new GlassBarItem("Open");
+            item.IsSeparator = false;
+            Assert.Equal("Open", item.Text);
+        }
+        #endregion
+
+        #region Loading animation
+        [Fact]
+        public void LoadingAnimation_EnabledAgainBeforeItStops_KeepsRunning()
+        {
+            using (DrivenBar bar = new DrivenBar(300))
+            {
+                bar.LoadingAnimationEnabled = true;
+                bar.LoadingAnimationEnabled = false;
+                bar.LoadingAnimationEnabled = true;
+                System.Threading.Thread.Sleep(100);
+                bar.Repaint();
+                Assert.True(bar.LoadingAnimationEnabled);
+
+                bar.LoadingAnimationEnabled = false;
+                System.Threading.Thread.Sleep(100);
+                bar.Repaint();
+                Assert.False(bar.LoadingAnimationEnabled);
+            }
         }
         #endregion
     }
