@@ -101,28 +101,31 @@ namespace Cubo
                 var autorun = Drive + "Autorun.inf";
                 if (File.Exists(autorun))
                 {
-                    var datos = new FileStream(autorun, FileMode.OpenOrCreate, FileAccess.Read);
-                    var leer = new StreamReader(datos);
-                    leer.ReadLine();
-                    var lab = "";
-                    lab = leer.ReadLine();
-                    leer.ReadLine();
-                    var titu = leer.ReadLine();
-                    Titulo.Text = titu.Substring(titu.IndexOf("=") + 1);
-                    leer.ReadLine();
-                    leer.ReadLine();
-                    leer.ReadLine();
-                    leer.ReadLine();
-                    leer.ReadLine();
-                    leer.ReadLine();
-                    var nota = "";
-                    nota = leer.ReadLine();
-                    if (nota[nota.Length - 1] == '1')
-                        note.AvisaNota();
-                    var car = "";
-                    car = leer.ReadLine();
-                    leer.Close();
-                    datos.Close();
+                    // The using blocks close the file also when a short or empty line throws.
+                    using (var datos = new FileStream(autorun, FileMode.OpenOrCreate, FileAccess.Read))
+                    using (var leer = new StreamReader(datos))
+                    {
+                        leer.ReadLine();
+                        var lab = "";
+                        lab = leer.ReadLine();
+                        leer.ReadLine();
+                        var titu = leer.ReadLine();
+                        Titulo.Text = titu.Substring(titu.IndexOf("=") + 1);
+                        leer.ReadLine();
+                        leer.ReadLine();
+                        leer.ReadLine();
+                        leer.ReadLine();
+                        leer.ReadLine();
+                        leer.ReadLine();
+                        var nota = "";
+                        nota = leer.ReadLine();
+                        if (nota[nota.Length - 1] == '1')
+                            note.AvisaNota();
+                        var car = "";
+                        car = leer.ReadLine();
+                        leer.Close();
+                        datos.Close();
+                    }
                 }
             }
             catch
@@ -384,15 +387,15 @@ namespace Cubo
 
         /// <summary>
         /// Closing is cancelled unless close is set, so only the exit, eject and drive-removal
-        /// paths end the app. The toggle at the end reads Notifi.Visible, so setting it to true
-        /// first sends the toggle into its show branch.
+        /// paths end the app. The toggle at the end reads Notifi.Visible, so setting it to false
+        /// first sends the toggle into its hide branch: any other close hides the panel to the tray.
         /// </summary>
         private void Cubo_FormClosing(object sender, FormClosingEventArgs e)
         {
             if (!close)
             {
                 e.Cancel = true;
-                Notifi.Visible = true;
+                Notifi.Visible = false;
             }
             else
             {

@@ -94,6 +94,7 @@ namespace Cubo
                     Vent.Show(b);
                     Vent.Visible = false;
                     Vent.ShowDialog();
+                    Vent.Dispose();
                     // Clears the selection so a later edit or delete needs a new pick.
                     nota.NotaSel = new Nota();
 
@@ -106,6 +107,7 @@ namespace Cubo
                         Vent.Show(b);
                         Vent.Visible = false;
                         Vent.ShowDialog();
+                        Vent.Dispose();
                         nota.NotaSel = new Nota();
                     }
                     break;

@@ -93,6 +93,7 @@ namespace Cubo
                     Vent.Show(b);
                     Vent.Visible = false;
                     Vent.ShowDialog();
+                    Vent.Dispose();
                     // Clears the selection so a later edit or delete needs a new pick.
                     recu.RecurSel = new Recurso();
                     break;
@@ -104,6 +105,7 @@ namespace Cubo
                         Vent.Show(b);
                         Vent.Visible = false;
                         Vent.ShowDialog();
+                        Vent.Dispose();
                         recu.RecurSel = new Recurso();
                     }
                     break;

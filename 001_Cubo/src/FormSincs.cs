@@ -87,6 +87,7 @@ namespace Cubo
                     Vent.Show(b);
                     Vent.Visible = false;
                     Vent.ShowDialog();
+                    Vent.Dispose();
                     sinc.SincSel = new Sinc();
                     break;
                 case 2:
@@ -97,6 +98,7 @@ namespace Cubo
                         Vent.Show(b);
                         Vent.Visible = false;
                         Vent.ShowDialog();
+                        Vent.Dispose();
                         sinc.SincSel = new Sinc();
                     }
                     break;

@@ -38,10 +38,10 @@ namespace Cubo
                 doc.XmlResolver = null;
 
                 //Carga el doc desde el lector
-                doc.Load(reader);
+                try { doc.Load(reader); }
 
-                //Sierra el lector
-                reader.Close();
+                //Sierra el lector, tambien cuando la carga falla
+                finally { reader.Close(); }
                 XmlDocumentFragment elem = doc.CreateDocumentFragment();
                 // Escaping keeps markup characters in the fields from breaking the fragment.
                 elem.InnerXml = "<Nota><titulo>" + System.Security.SecurityElement.Escape(nota.Nombre) + "</titulo><fecha>" + System.Security.SecurityElement.Escape(nota.Fecha) + "</fecha><descripcion>" + System.Security.SecurityElement.Escape(nota.Descripcion) + "</descripcion></Nota>";
@@ -54,7 +54,11 @@ namespace Cubo
 
                 // The reader is closed before this so that the file can be written.
                 doc.Save(ruta);
-            }catch{}
+            }catch (Exception ex)
+            {
+                MessageBox.Show("No se pudo guardar la nota.\n\n" + ex.Message, "Aviso",
+                    MessageBoxButtons.OK, MessageBoxIcon.Warning);
+            }
 
         }
         /// <summary>
@@ -64,7 +68,8 @@ namespace Cubo
         public void EditarNota(Nota oldnota, Nota newnota)
         { 
                       
-            Nota[] notas = CargaNotas();
+            Nota[] notas = CargaNotas(true);
+            if (notas == null) return;
             BorrarXML();
             
             for (int i = 0; i < notas.Length - 1; i++)
@@ -105,7 +110,8 @@ namespace Cubo
 
         public void BorarNota(Nota nota)
         {
-            Nota[] notas = CargaNotas();
+            Nota[] notas = CargaNotas(true);
+            if (notas == null) return;
             BorrarXML();
             for (int i = 0; i < notas.Length - 1; i++)
             {
@@ -122,9 +128,11 @@ namespace Cubo
          /// <summary>
          /// The array grows by one after each note, so it always holds one slot more than the notes
          /// read; three notes give Length 4, and callers stop at Length - 1. On any load error the
-         /// slots filled so far are returned.
+         /// slots filled so far are returned, unless avisar is set: EditarNota and BorarNota rewrite
+         /// the file from this list, so for them the error is shown and null is returned, and
+         /// nothing is wiped.
          /// </summary>
-         Nota[] CargaNotas()
+         Nota[] CargaNotas(bool avisar = false)
         {
             Nota[] notas = new Nota[1];
 
@@ -175,15 +183,20 @@ namespace Cubo
                 }
                 return notas;
             }
-            catch
+            catch (Exception ex)
             {
-                return notas;
+                if (!avisar) return notas;
+                MessageBox.Show("No se pudieron leer las notas.\n\n" + ex.Message, "Aviso",
+                    MessageBoxButtons.OK, MessageBoxIcon.Warning);
+                return null;
             }
                
         }
         
         public void LoadNotes(Panel contenedor, int modo)
         {
+            // Clear alone would leave the old entries undisposed, with their window handles.
+            for (int c = contenedor.Controls.Count - 1; c >= 0; c--) contenedor.Controls[c].Dispose();
             contenedor.Controls.Clear();
             Nota[] notas = CargaNotas();
 
@@ -221,7 +234,8 @@ namespace Cubo
 
         public void AvisaNota()
         {
-            // Every call attaches one more Tick handler.
+            // The handler is detached first, so a second call does not attach it twice.
+            time.Tick -= new EventHandler(Time_tick);
             time.Tick +=new EventHandler(Time_tick);
             time.Interval = 10000;
             time.Start();
@@ -239,7 +253,8 @@ namespace Cubo
         {
 
             Nota[] notas = CargaNotas();
-            
+            // A note deleted while the timer runs can leave x past the spare slot.
+            if (x > notas.Length - 1) x = notas.Length - 1;
 
             if (Convert.ToDateTime(notas[x].Fecha) >= DateTime.Today && Convert.ToDateTime(notas[x].Fecha) <= DateTime.Today.AddDays(+1))
             {
@@ -252,10 +267,10 @@ namespace Cubo
                
             }
 
-            // Stops once x has reached the trailing spare slot; x is never reset, so a later start
-            // goes on from there.
-            if (x == notas.Length - 1) time.Stop();
-            x++;
+            // Stops once x has reached the trailing spare slot; x goes back to 0, so a later start
+            // checks every note again.
+            if (x == notas.Length - 1) { time.Stop(); x = 0; }
+            else x++;
         }
     }
 }

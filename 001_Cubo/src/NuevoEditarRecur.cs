@@ -197,13 +197,12 @@ namespace Cubo
         }
 
         /// <summary>
-        /// ShowDialog's result is not read, so cancelling writes back whatever FileName already
-        /// held.
+        /// Cancelling the browser leaves the path and the icon as they were.
         /// </summary>
         private void BtnArchivoRecur_Click(object sender, EventArgs e)
         {
             //Muestra la ventana con el buscador de archivos
-            OpenFile.ShowDialog();
+            if (OpenFile.ShowDialog() != DialogResult.OK) return;
 
             //Cambia el texto del TextBox de la ruta para que quede con la del archivo seleccionado.
             this.TbRutaRecur.Text = this.OpenFile.FileName;
@@ -213,12 +212,12 @@ namespace Cubo
         }
 
         /// <summary>
-        /// On cancel, SelectedPath keeps its previous value, at first the drive root set in Load.
+        /// Cancelling the browser leaves the path and the icon as they were.
         /// </summary>
         private void BtnCarpetaRecur_Click(object sender, EventArgs e)
         {
             //Muestra la ventana con el buscador de carpetas
-            OpenFolder.ShowDialog();
+            if (OpenFolder.ShowDialog() != DialogResult.OK) return;
 
             //Cambia el texto del TextBox de la ruta para que quede con la de la carpeta seleccionada.
             this.TbRutaRecur.Text = this.OpenFolder.SelectedPath;

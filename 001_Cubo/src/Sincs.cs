@@ -219,6 +219,8 @@ namespace Cubo
 		}
 		public void LoadSincs(Panel contenedor, int modo)
 		{
+			// Clear alone would leave the old entries undisposed, with their window handles.
+			for (int c = contenedor.Controls.Count - 1; c >= 0; c--) contenedor.Controls[c].Dispose();
 			contenedor.Controls.Clear();
 			Sinc[] sincs = CargaSincs();
             

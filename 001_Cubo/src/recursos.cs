@@ -140,24 +140,33 @@ namespace Cubo
                 {
                     if (recursos[i].Ruta == recur.Ruta && recursos[i].Nombre == recur.Nombre && recursos[i].Descripcion == recur.Descripcion) 
                     {
-                        //Borra la carpeta o archivo del acceso directo
-                        if (File.Exists(recur.Ruta))
+                        try
                         {
-                            //si es un EXE y esta en su propia carpeta, borra el directorio
-                            FileInfo file = new FileInfo(recur.Ruta);
-                            if (file.Extension == ".exe")
+                            //Borra la carpeta o archivo del acceso directo
+                            if (File.Exists(recur.Ruta))
                             {
-                                // Programs were copied with their folder, so the whole folder is
-                                // removed.
-                                Directory.Delete(file.Directory.FullName, true);
+                                //si es un EXE y esta en su propia carpeta, borra el directorio
+                                FileInfo file = new FileInfo(recur.Ruta);
+                                if (file.Extension == ".exe")
+                                {
+                                    // Programs were copied with their folder, so the whole folder is
+                                    // removed.
+                                    Directory.Delete(file.Directory.FullName, true);
+                                }
+                                    //si es un archivo cualquiera, borralo
+                                else
+                                    File.Delete(recur.Ruta);
                             }
-                                //si es un archivo cualquiera, borralo
+                                //si es una carpeta borrala
                             else
-                                File.Delete(recur.Ruta);
+                                Directory.Delete(recur.Ruta, true);
                         }
-                            //si es una carpeta borrala
-                        else
-                            Directory.Delete(recur.Ruta, true);
+                        // A copy that cannot be removed keeps its entry, and the entries after it
+                        // are still written back.
+                        catch
+                        {
+                            GuardaRecurso(recursos[i]);
+                        }
                     }
                     else
                         GuardaRecurso(recursos[i]);
@@ -219,6 +228,8 @@ namespace Cubo
 
         public void LoadRecurs(Panel contenedor, int modo)
         {
+            // Clear alone would leave the old entries undisposed, with their window handles.
+            for (int c = contenedor.Controls.Count - 1; c >= 0; c--) contenedor.Controls[c].Dispose();
             contenedor.Controls.Clear();
 
             Recurso[] recursos = CargaRecursos();

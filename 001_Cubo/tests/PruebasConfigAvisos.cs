@@ -125,6 +125,15 @@ namespace Cubo.Tests
             Assert.Single(Abiertos());
             Assert.Equal(1, focos);
 
+            // Una nota borrada con el temporizador en marcha deja x pasado el hueco final: el tick
+            // llega al final sin fallar, y el siguiente arranque empieza otra vez por la primera.
+            notas.BorarNota(new Nota { Nombre = "Semana", Fecha = DateTime.Today.AddDays(7).ToShortDateString(), Descripcion = "x" });
+            Llamar(notas, "Time_tick");
+            Assert.Single(Abiertos());
+            Llamar(notas, "Time_tick");
+            Assert.Equal(2, Abiertos().Length);
+            foreach (Avisos otro in Abiertos().Where(a => a != av)) otro.Dispose();
+
             Entorno.Pulsar(av.Controls["BtnCerrar"]);
             Assert.Empty(Abiertos());
         }

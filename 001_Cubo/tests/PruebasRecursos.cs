@@ -79,10 +79,16 @@ namespace Cubo.Tests
         {
             Recursos recursos = new Recursos();
             recursos.GuardaRecurso(new Recurso { Nombre = "Nota", Ruta = Entorno.Archivo("n.txt", "n"), Descripcion = "d" });
+            recursos.GuardaRecurso(new Recurso { Nombre = "Otra", Ruta = Entorno.Archivo("o.txt", "o"), Descripcion = "d" });
+            Recurso nota = Seleccionar(recursos, 0);
             File.Delete(Path.Combine(Entorno.Recurs, "n.txt"));
 
-            Assert.Empty(Fichas(recursos));
+            Assert.Equal(new[] { "Otra" }, Fichas(recursos).Select(f => f.Boton.Text));
             Assert.Contains("<titulo>Nota</titulo>", File.ReadAllText(Path.Combine(Entorno.Sistema, "recurs.cube")));
+
+            // Borrar un recurso cuya copia no se puede quitar no se lleva los que van detras.
+            recursos.BorarRecurso(nota);
+            Assert.Equal(new[] { "Otra" }, Fichas(recursos).Select(f => f.Boton.Text));
         }
     }
 }

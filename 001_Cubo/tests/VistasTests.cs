@@ -134,6 +134,25 @@ namespace Cubo.Tests
         }
 
         [Fact]
+        public void Notas_ArchivoDañadoNoSeVacíaYSeAvisa()
+        {
+            Nota nota = new Nota { Nombre = "Pan", Fecha = "03/04/2030", Descripcion = "x" };
+            Notas notas = new Notas();
+            notas.GuardaNota(nota);
+            string ruta = Path.Combine(Entorno.Sistema, "notas.cube");
+            File.AppendAllText(ruta, "<NOTAS>");
+            string antes = File.ReadAllText(ruta);
+
+            using (new Respuestas(Contestar(DialogResult.OK), Contestar(DialogResult.OK), Contestar(DialogResult.OK)))
+            {
+                notas.EditarNota(nota, new Nota { Nombre = "Leche", Fecha = nota.Fecha, Descripcion = "y" });
+                notas.BorarNota(nota);
+                notas.GuardaNota(nota);
+            }
+            Assert.Equal(antes, File.ReadAllText(ruta));
+        }
+
+        [Fact]
         public void NuevoEditarNotas_MarcaLosCamposVacíosYNoGuarda()
         {
             NuevoEditarNotas d = new NuevoEditarNotas(new Nota(), 1);
