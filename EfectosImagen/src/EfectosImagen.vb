@@ -376,10 +376,10 @@ Public Class EfectosImagen
         Dim grBuffer As Graphics = Graphics.FromImage(Imagen)
 
         ' calculate block size for the filter
-        Dim blockWidth As Integer = 3 * Int(x0 \ 3)
+        Dim blockWidth As Integer = 3 * (x0 \ 3)
         ' x0 and y0 are 0 here, so both block offsets are 0 and the grid starts at the
         ' top-left corner.
-        Dim blockHeight As Integer = 2 * Int(y0 \ 2)
+        Dim blockHeight As Integer = 2 * (y0 \ 2)
 
         Dim x As Integer
         Dim y As Integer
@@ -387,8 +387,8 @@ Public Class EfectosImagen
         ' The For limits are evaluated once, so reassigning x0 and width inside the loop does
         ' not change how far x runs. Blocks are 3 wide and 2 tall and never overlap, so
         ' GetPixel always sees pixels not yet filled.
-        For x = blockWidth To CInt(x0 + width) Step 3
-            For y = blockHeight To CInt(y0 + height) Step 2
+        For x = blockWidth To x0 + width Step 3
+            For y = blockHeight To y0 + height Step 2
                 x0 = x
                 y0 = y
 
