@@ -1386,15 +1386,13 @@ Public Class EfectosImagen
         ' pixel are taken as blue, green and red.
         Dim PixelSize As Integer = Image.GetPixelFormatSize(Imagen.PixelFormat) \ 8
         Dim Scan0 As IntPtr = bmData.Scan0
-        ' Stride here holds the total buffer size, bmData.Stride * Height, and not the bytes
-        ' of one row.
-        Dim Stride = bmData.Stride * Resultado.Height
-        Dim p() As Byte = New Byte(Stride - 1) {}
+        Dim bytes = bmData.Stride * Resultado.Height
+        Dim p() As Byte = New Byte(bytes - 1) {}
 
         R = Red / 100
         G = Green / 100
         B = Blue / 100
-        Marshal.Copy(Scan0, p, 0, Stride)
+        Marshal.Copy(Scan0, p, 0, bytes)
         Dim r255(255) As Byte, g255(255) As Byte, b255(255) As Byte
         ' This builds a 256-entry gradient: index 0 is ColorOscura, index 255 is ColorClara,
         ' and values in between are interpolated linearly per channel and rounded.
@@ -1429,7 +1427,7 @@ Public Class EfectosImagen
             Next
         Next
 
-        Marshal.Copy(p, 0, Scan0, Stride)
+        Marshal.Copy(p, 0, Scan0, bytes)
         Resultado.UnlockBits(bmData)
 
         Return Resultado
