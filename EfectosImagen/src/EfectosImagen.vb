@@ -1100,12 +1100,12 @@ Public Class EfectosImagen
                                            New Single() {r, g, b, a, 1}}
 
         Dim matrizFinal As New System.Drawing.Imaging.ColorMatrix(MatrizDeColor)
-        Dim gNegatives As New System.Drawing.Imaging.ImageAttributes()
+        Dim atributos As New System.Drawing.Imaging.ImageAttributes()
 
-        gNegatives.SetColorMatrix(matrizFinal, System.Drawing.Imaging.ColorMatrixFlag.Default, System.Drawing.Imaging.ColorAdjustType.Default)
-        gráficos.DrawImage(Imagen, New Rectangle(0, 0, Imagen.Width, Imagen.Height), 0, 0, Imagen.Width, Imagen.Height, GraphicsUnit.Pixel, gNegatives)
+        atributos.SetColorMatrix(matrizFinal, System.Drawing.Imaging.ColorMatrixFlag.Default, System.Drawing.Imaging.ColorAdjustType.Default)
+        gráficos.DrawImage(Imagen, New Rectangle(0, 0, Imagen.Width, Imagen.Height), 0, 0, Imagen.Width, Imagen.Height, GraphicsUnit.Pixel, atributos)
         gráficos.Dispose()
-        gNegatives.Dispose()
+        atributos.Dispose()
 
         Return nuevaImagen
     End Function
@@ -1300,11 +1300,11 @@ Public Class EfectosImagen
         MatrizDeColor(4) = otroEje
 
         Dim matrizFinal As New System.Drawing.Imaging.ColorMatrix(MatrizDeColor)
-        Dim gNegatives As New System.Drawing.Imaging.ImageAttributes()
+        Dim atributos As New System.Drawing.Imaging.ImageAttributes()
 
-        gNegatives.SetColorMatrix(matrizFinal)
+        atributos.SetColorMatrix(matrizFinal)
         Dim gráficos As Graphics = Graphics.FromImage(Imagen)
-        gráficos.DrawImage(Imagen, New Rectangle(0, 0, Imagen.Width, Imagen.Height), 0, 0, Imagen.Width, Imagen.Height, GraphicsUnit.Pixel, gNegatives)
+        gráficos.DrawImage(Imagen, New Rectangle(0, 0, Imagen.Width, Imagen.Height), 0, 0, Imagen.Width, Imagen.Height, GraphicsUnit.Pixel, atributos)
         gráficos.Dispose()
 
         Return Imagen
@@ -1328,12 +1328,12 @@ Public Class EfectosImagen
         MatrizDeColor(4) = otroEje
 
         Dim matrizFinal As New System.Drawing.Imaging.ColorMatrix(MatrizDeColor)
-        Dim gNegatives As New System.Drawing.Imaging.ImageAttributes()
+        Dim atributos As New System.Drawing.Imaging.ImageAttributes()
 
-        gNegatives.SetColorMatrix(matrizFinal)
+        atributos.SetColorMatrix(matrizFinal)
         Dim nuevaImagen As New Bitmap(Imagen)
         Dim gráficos As Graphics = Graphics.FromImage(nuevaImagen)
-        gráficos.DrawImage(Imagen, New Rectangle(0, 0, Imagen.Width, Imagen.Height), 0, 0, Imagen.Width, Imagen.Height, GraphicsUnit.Pixel, gNegatives)
+        gráficos.DrawImage(Imagen, New Rectangle(0, 0, Imagen.Width, Imagen.Height), 0, 0, Imagen.Width, Imagen.Height, GraphicsUnit.Pixel, atributos)
         gráficos.Dispose()
 
         Return nuevaImagen
@@ -1356,11 +1356,11 @@ Public Class EfectosImagen
         MatrizDeColor(4) = otroEje
 
         Dim matrizFinal As New System.Drawing.Imaging.ColorMatrix(MatrizDeColor)
-        Dim gNegatives As New System.Drawing.Imaging.ImageAttributes()
+        Dim atributos As New System.Drawing.Imaging.ImageAttributes()
 
-        gNegatives.SetColorMatrix(matrizFinal, System.Drawing.Imaging.ColorMatrixFlag.Default, System.Drawing.Imaging.ColorAdjustType.Default)
+        atributos.SetColorMatrix(matrizFinal, System.Drawing.Imaging.ColorMatrixFlag.Default, System.Drawing.Imaging.ColorAdjustType.Default)
         Dim gráficos As Graphics = Graphics.FromImage(Imagen)
-        gráficos.DrawImage(Imagen, New Rectangle(0, 0, Imagen.Width, Imagen.Height), 0, 0, Imagen.Width, Imagen.Height, GraphicsUnit.Pixel, gNegatives)
+        gráficos.DrawImage(Imagen, New Rectangle(0, 0, Imagen.Width, Imagen.Height), 0, 0, Imagen.Width, Imagen.Height, GraphicsUnit.Pixel, atributos)
 
         Return Imagen
     End Function
@@ -1573,12 +1573,12 @@ Public Class EfectosImagen
         MatrizDeColor(4) = otroEje
 
         Dim matrizFinal As New System.Drawing.Imaging.ColorMatrix(MatrizDeColor)
-        Dim gNegatives As New System.Drawing.Imaging.ImageAttributes()
+        Dim atributos As New System.Drawing.Imaging.ImageAttributes()
 
-        gNegatives.SetColorMatrix(matrizFinal)
+        atributos.SetColorMatrix(matrizFinal)
         'Escribir los pixeles de la imagen
         Dim gráficos As Graphics = Graphics.FromImage(Imagen)
-        gráficos.DrawImage(Imagen, New Rectangle(0, 0, Imagen.Width, Imagen.Height), 0, 0, Imagen.Width, Imagen.Height, GraphicsUnit.Pixel, gNegatives)
+        gráficos.DrawImage(Imagen, New Rectangle(0, 0, Imagen.Width, Imagen.Height), 0, 0, Imagen.Width, Imagen.Height, GraphicsUnit.Pixel, atributos)
         gráficos.Dispose()
 
         Return Imagen
@@ -1607,13 +1607,13 @@ Public Class EfectosImagen
         ' gives a sum of 150, so the result is red 150, green 59 and blue 32. White gives
         ' (255, 255, 165).
         Dim matrizFinal As New System.Drawing.Imaging.ColorMatrix(MatrizDeColor)
-        Dim ejeAlpha2 As New System.Drawing.Imaging.ImageAttributes()
-        ejeAlpha2.SetColorMatrix(matrizFinal)
+        Dim atributos As New System.Drawing.Imaging.ImageAttributes()
+        atributos.SetColorMatrix(matrizFinal)
 
         '***************************************
         ' escribir a una imagen
         Dim gráficos As Graphics = Graphics.FromImage(Imagen)
-        gráficos.DrawImage(Imagen, New Rectangle(0, 0, Imagen.Width, Imagen.Height), 0, 0, Imagen.Width, Imagen.Height, GraphicsUnit.Pixel, ejeAlpha2)
+        gráficos.DrawImage(Imagen, New Rectangle(0, 0, Imagen.Width, Imagen.Height), 0, 0, Imagen.Width, Imagen.Height, GraphicsUnit.Pixel, atributos)
         gráficos.Dispose()
 
         Return Imagen
