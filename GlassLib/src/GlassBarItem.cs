@@ -41,7 +41,7 @@ namespace GlassLib
         Rendering.DrawState     m_stateCurrent = Rendering.DrawState.Normal;
         object                  m_objTag = null;
         GlassBar                m_gbOwner = null;
-        bool                    m_fHidden = false;
+        bool                    m_fEligible = false;
         bool                    m_fVisible = true;
         bool                    m_fEnabled = true;
         bool                    m_fIsMain = false;
@@ -350,8 +350,8 @@ namespace GlassLib
         {
             // Index starts at -1, so an item that was never given a slot is never eligible. The
             // setter only sets the flag that the getter also requires.
-            get { return (m_fHidden && Visible && Enabled && Index > -1); }
-            set { m_fHidden = value; }
+            get { return (m_fEligible && Visible && Enabled && Index > -1); }
+            set { m_fEligible = value; }
         }
 
         /// <summary>
