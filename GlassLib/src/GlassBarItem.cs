@@ -487,15 +487,15 @@ namespace GlassLib
 
                 if (m_tmrTransition.Enabled)
                 {
-                    float fNOI = CalculateOldImageOpacity();
+                    float fOldOpacity = CalculateOldImageOpacity();
                     
-                    // fNOI is already clamped to 0..1, so the current look gets the remaining
+                    // fOldOpacity is already clamped to 0..1, so the current look gets the remaining
                     // weight; e.g. one tick into a forward fade m_flOpacity is 0.25, the old look
                     // draws at 0.75 and the new one at 0.25.
-                    fOpacity = Math.Abs(1 - fNOI);
+                    fOpacity = Math.Abs(1 - fOldOpacity);
 
                     // The previous look is painted first so the current look blends over it.
-                    gbrRenderer.DrawItemBackground(graphics, Kind, m_stateLast, fNOI, ClientRectangle);
+                    gbrRenderer.DrawItemBackground(graphics, Kind, m_stateLast, fOldOpacity, ClientRectangle);
                 }
 
                 gbrRenderer.DrawItemBackground(graphics, Kind, m_stateCurrent, fOpacity, ClientRectangle);
