@@ -269,9 +269,9 @@ namespace GlassLib
                     switch (m_stateCurrent)
                     {
                         case Rendering.DrawState.Normal:
-                            m_fReverseAnim = (value == Rendering.DrawState.Pushed) ? true : false; break;
+                            m_fReverseAnim = (value == Rendering.DrawState.Pushed); break;
                         case Rendering.DrawState.Hot:
-                            m_fReverseAnim = (value == Rendering.DrawState.Normal) ? true : false; break;
+                            m_fReverseAnim = (value == Rendering.DrawState.Normal); break;
                         case Rendering.DrawState.Pushed:
                             m_fReverseAnim = true; break;
                     }
