@@ -82,9 +82,9 @@ namespace GlassLib
         private Timer tmrLoadingAnim;
 
         /// <summary>
-        /// Represents the width of the animation image.
+        /// Holds the x-offset at which the sliding animation image comes to rest.
         /// </summary>
-        private static int s_cxLoadingAnimOffset = 15;
+        private static int s_cxLoadingAnimMaxOffset = 15;
 
         /// <summary>
         /// ToolTip of <see cref="GlassBar"/>.
@@ -1015,7 +1015,7 @@ namespace GlassLib
             if (m_fUseAnimations)
             {
                 m_cxLoadingAnimOffset += m_iMultiplier * 5;
-                if (m_cxLoadingAnimOffset > s_cxLoadingAnimOffset) m_cxLoadingAnimOffset = s_cxLoadingAnimOffset;
+                if (m_cxLoadingAnimOffset > s_cxLoadingAnimMaxOffset) m_cxLoadingAnimOffset = s_cxLoadingAnimMaxOffset;
                 else if (m_cxLoadingAnimOffset < -Renderer.AnimationStrip.Width)
                     tmrLoadingAnim.Enabled = false;
             }
@@ -1023,7 +1023,7 @@ namespace GlassLib
             {
                 // Without animations the image jumps straight to its resting offset, and disabling
                 // stops the timer on the next tick.
-                if (m_iMultiplier == 1) m_cxLoadingAnimOffset = s_cxLoadingAnimOffset;
+                if (m_iMultiplier == 1) m_cxLoadingAnimOffset = s_cxLoadingAnimMaxOffset;
                 else
                     tmrLoadingAnim.Enabled = false;
             }
