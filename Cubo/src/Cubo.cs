@@ -106,8 +106,7 @@ namespace Cubo
                     using (var leer = new StreamReader(datos))
                     {
                         leer.ReadLine();
-                        var lab = "";
-                        lab = leer.ReadLine();
+                        leer.ReadLine();
                         leer.ReadLine();
                         var titu = leer.ReadLine();
                         Titulo.Text = titu.Substring(titu.IndexOf("=") + 1);
@@ -117,12 +116,10 @@ namespace Cubo
                         leer.ReadLine();
                         leer.ReadLine();
                         leer.ReadLine();
-                        var nota = "";
-                        nota = leer.ReadLine();
+                        var nota = leer.ReadLine();
                         if (nota[nota.Length - 1] == '1')
                             note.AvisaNota();
-                        var car = "";
-                        car = leer.ReadLine();
+                        leer.ReadLine();
                         leer.Close();
                         datos.Close();
                     }
