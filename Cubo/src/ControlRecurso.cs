@@ -16,7 +16,7 @@ namespace Cubo
             // read it from here.
             Boton.AccessibleName = recur.Ruta;
             Boton.AccessibleDescription = recur.Descripcion;
-            Boton.Image = (Image)Win32.GetBigIcon(Boton.AccessibleName);
+            Boton.Image = Win32.GetBigIcon(Boton.AccessibleName);
         }
 
         private void BtnEjecutar_Click(object sender, EventArgs e)
