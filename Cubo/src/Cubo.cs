@@ -9,8 +9,6 @@ using Cubo.Properties;
 using EfectosImagen;
 using static GlassLib.Dwm;
 using USB;
-using Button = System.Windows.Forms.Button;
-using Cursors = System.Windows.Forms.Cursors;
 
 namespace Cubo
 {
